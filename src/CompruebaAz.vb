@@ -596,9 +596,7 @@ Public Class CompruebaAz
         Dim resultado As Boolean = False
         On Error Resume Next
         If My.Computer.Network.IsAvailable = True Then
-            If My.Computer.Network.Ping("www.google.com", 1000) = True Then
-                resultado = True
-            End If
+            resultado = My.Computer.Network.Ping("www.google.com", 1000)
         End If
         On Error GoTo 0
         Return resultado

@@ -1,6 +1,7 @@
-' The program's connection to its Access database through OleDb. Where OleDb cannot be created
-' (under Mono it throws NotImplementedException), a replacement hands on to Mono's SQLite on the
-' same file, and _conexion stays Nothing. The file is named by the setting RutaBaseDatos.
+' The program's connection to its Access database through OleDb. Under Mono, OleDb cannot be
+' created (its constructor, and then its finalizer, throw NotImplementedException), so there a
+' replacement hands on to Mono's SQLite on the same file, and _conexion stays Nothing. The file is
+' named by the setting RutaBaseDatos.
 Imports System.Data.OleDb
 
 Namespace Global.Utilidades
@@ -13,12 +14,12 @@ Namespace Global.Utilidades
         Public Shared Function AbrirConexion() As ConexionBD
             Dim bd As New ConexionBD
             Dim ruta As String = IO.Path.Combine(Application.StartupPath, Global.Buscar_Actualizaciones.My.Settings.RutaBaseDatos)
-            Try
+            If Type.GetType("Mono.Runtime") Is Nothing Then
                 bd._conexion = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ruta)
                 bd.conexion = bd._conexion
-            Catch ex As NotImplementedException
+            Else
                 bd.conexion = New Mono.Data.Sqlite.SqliteConnection("Data Source=" & ruta)
-            End Try
+            End If
             bd.conexion.Open()
             Return bd
         End Function
