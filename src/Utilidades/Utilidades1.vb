@@ -59,8 +59,9 @@ Namespace Global.Utilidades
             Using reg As RegistryKey = Clave("")
                 For Each key As String In reg.GetSubKeyNames()
                     Using sub_reg As RegistryKey = reg.OpenSubKey(key)
-                        If sub_reg.GetValue("Caducidad") IsNot Nothing AndAlso LeerFecha(sub_reg, "Caducidad") > fecha Then
-                            fecha = LeerFecha(sub_reg, "Caducidad")
+                        If sub_reg.GetValue("Caducidad") IsNot Nothing Then
+                            Dim caducidad As Date = LeerFecha(sub_reg, "Caducidad")
+                            If caducidad > fecha Then fecha = caducidad
                         End If
                     End Using
                 Next
