@@ -76,12 +76,11 @@ Namespace Global.Utilidades
         End Sub
 
         Public Function ObtenerTipoLic() As Integer
+            Dim registrado As Integer
             Using reg As RegistryKey = Clave("")
-                If CInt(reg.GetValue("RegOk", 0)) = 1 AndAlso ObtenerFechaCaducidad() >= Date.Today Then
-                    Return 1
-                End If
+                registrado = CInt(reg.GetValue("RegOk", 0))
             End Using
-            Return 0
+            Return If(registrado = 1 AndAlso ObtenerFechaCaducidad() >= Date.Today, 1, 0)
         End Function
 
         Public Function obtenerF_Instalacion() As Date
