@@ -38,10 +38,10 @@ Public Class CompruebaAz
     End Sub
 
     Private Sub AvisoAzure()
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
             Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
             Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
             Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
@@ -76,7 +76,9 @@ Public Class CompruebaAz
             End If
             resultproxy = proxy
             resultproxy.Close()
+            factory.Close()
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
 
         End Try
     End Sub
@@ -133,8 +135,8 @@ Public Class CompruebaAz
                     Else
                         Me.UpdateDemoLicense(Me.c_error, tip_lic_act, clientep, metodop, fdescuentoP, series_p, nazurep, Me.c_error.ObtenerFechaCaducidad(), numerop, empresap, tip_licp, vcod_tip_prog, key)
                     End If
-                    dt.Close()
                 End If
+                dt.Close()
 
             Else
                 Me.sw_err = False
@@ -176,10 +178,10 @@ Public Class CompruebaAz
             End If
         End If
         dt.Close()
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
             Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
             Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
             Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
@@ -190,7 +192,9 @@ Public Class CompruebaAz
             End If
             resultproxy = proxy
             resultproxy.Close()
+            factory.Close()
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
 
         End Try
 
@@ -244,11 +248,13 @@ Public Class CompruebaAz
             fdescuentoP = IIf(IsDBNull(dta(StringPool.GetString(1628))), "", dta(StringPool.GetString(1628)))
             metodop = IIf(IsDBNull(dta(StringPool.GetString(1647))), "", dta(StringPool.GetString(1647)))
         End If
+        dta.Close()
         consultas = StringPool.GetString(1666)
         dta = Me.CBase.ConsultaBD_DataTableReader(consultas)
         If dta.Read Then
             series_p = IIf(IsDBNull(dta(0)), "", dta(0))
         End If
+        dta.Close()
 
         key = ""
 
@@ -296,10 +302,10 @@ Public Class CompruebaAz
 
         If sw_actualizar Then
             Dim resultado As String = ""
+            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             Try
                 Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
                 Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-                Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
                 factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
                 Dim fcad As Date = c_error.ObtenerFechaCaducidad
@@ -373,7 +379,9 @@ Public Class CompruebaAz
                 End If
                 resultproxy = proxy
                 resultproxy.Close()
+                factory.Close()
             Catch ex As Exception
+                If factory IsNot Nothing Then factory.Abort()
 
             End Try
 
@@ -411,10 +419,10 @@ Public Class CompruebaAz
         End If
 
         If sw_actualizar Then
+            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             Try
                 Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
                 Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-                Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
                 factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
                 Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
@@ -472,7 +480,9 @@ Public Class CompruebaAz
                 End If
                 resultproxy = proxy
                 resultproxy.Close()
+                factory.Close()
             Catch ex As Exception
+                If factory IsNot Nothing Then factory.Abort()
 
             End Try
         End If
@@ -534,11 +544,11 @@ Public Class CompruebaAz
 
     Friend Sub SaveLicense(ByRef c_error As Utilidades.Utilidades1, ByVal cod_tip_prog As Integer, ByVal dias As Long, ByVal metodop As String, ByVal fdescuentoP As String, ByVal series_p As String, ByVal nazurep As String, ByVal numerop As Long, ByVal empresap As String, ByVal tip_licp As String, ByVal key As String)
         Dim resultado As String = ""
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
 
             Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
             Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
             Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
             Dim resultproxy As ServiceModel.IClientChannel
@@ -580,7 +590,9 @@ Public Class CompruebaAz
             End If
             resultproxy = proxy
             resultproxy.Close()
+            factory.Close()
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
         End Try
 
     End Sub
@@ -611,10 +623,10 @@ Public Class CompruebaAz
 
     Private Function obtenerVersionNueva() As String
         Dim result As String = StringPool.GetString(5480)
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
             Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
             Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
             Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
@@ -627,7 +639,9 @@ Public Class CompruebaAz
             End If
             resultproxy = proxy
             resultproxy.Close()
+            factory.Close()
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
 
         End Try
         Return result
@@ -635,11 +649,11 @@ Public Class CompruebaAz
 
     Private Sub GrabarLicencia(ByVal licencia As String, ByVal cod_tip_prog As Integer)
         Dim cadena As String = ""
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
             If validaLicencia(licencia) Then
                 Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
                 Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-                Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
                 factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
                 Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
@@ -690,8 +704,10 @@ Public Class CompruebaAz
 
                 resultproxy = proxy
                 resultproxy.Close()
+                factory.Close()
             End If
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
 
         End Try
 
@@ -726,17 +742,19 @@ Public Class CompruebaAz
     Private Function obtenerLicencia_X_LicenciaTemporal(ByVal licencia As String, ByVal cod_tip_prog As Integer) As String
         Dim cadena As String = ""
 
+        Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
             Dim binding As ServiceModel.BasicHttpBinding = New ServiceModel.BasicHttpBinding
             Dim endpoint As ServiceModel.EndpointAddress = New ServiceModel.EndpointAddress(StringPool.GetString(66))
-            Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
             factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
             Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
             Dim resultproxy As ServiceModel.IClientChannel
             cadena = proxy.ObtenerLicencia_X_LicenciaTemporal(licencia, cod_tip_prog)
             resultproxy = proxy
             resultproxy.Close()
+            factory.Close()
         Catch ex As Exception
+            If factory IsNot Nothing Then factory.Abort()
             cadena = ""
         End Try
         Return cadena
