@@ -87,22 +87,21 @@ Public Class CompruebaAz
 
         If Me.TieneConexionAInternet = True Then
 
-            Dim key As String = ""
-            Dim series_p As String = ""
-            Dim tip_licp As String = ""
-            Dim fechap As Date = Date.Now
-            Dim numerop As Long = 0
-            Dim metodop As String = ""
-            Dim empresap As String = ""
-            Dim nazurep As String = ""
-            Dim clientep As Long = 0
-            Dim fdescuentoP As String = ""
+            Dim version As String = ""
+            Dim pais As String = ""
+            Dim telefono As String = ""
+            Dim nroFacturas As Long = 0
+            Dim direccion As String = ""
+            Dim nombre As String = ""
+            Dim email As String = ""
+            Dim nroAccesos As Long = 0
+            Dim ciudad As String = ""
             Dim tip_lic_act As Integer = Me.c_error.ObtenerTipoLic()
             Dim consultaP As String = ""
             Dim dt As DataTableReader
             Dim hayQconsultar As Boolean = True
-            clientep = GetLastCheckDays()
-            If clientep > 30 Then
+            nroAccesos = GetAccessCount()
+            If nroAccesos > 30 Then
                 consultaP = StringPool.GetString(379) & disco_num & procAzure & StringPool.GetString(333)
                 dt = Me.CBase.ConsultaBD_DataTableReader(consultaP)
                 If dt.Read Then
@@ -122,18 +121,18 @@ Public Class CompruebaAz
                 End If
 
                 Me.actualizaFHucdAzure()
-                numerop = GetInstallationCount()
-                Me.LoadProgramInfo(empresap, nazurep, tip_licp, fdescuentoP, series_p, metodop, key)
+                nroFacturas = GetInvoiceCount()
+                Me.LoadProgramInfo(nombre, email, telefono, ciudad, pais, direccion, version)
                 consultaP = StringPool.GetString(792) & disco_num & procAzure & StringPool.GetString(333)
                 dt = Me.CBase.ConsultaBD_DataTableReader(consultaP)
                 If dt.Read Then
                     Dim vfecha_actualizacion_azure As String = CStr(dt(StringPool.GetString(336)))
-                    Me.VerifyLicense(Me.c_error, vfecha_actualizacion_azure, vcod_tip_prog, clientep, metodop, fdescuentoP, series_p, nazurep, numerop, empresap, tip_licp, key)
+                    Me.VerifyLicense(Me.c_error, vfecha_actualizacion_azure, vcod_tip_prog, nroAccesos, direccion, ciudad, pais, email, nroFacturas, nombre, telefono, version)
                 Else
                     If tip_lic_act = 1 AndAlso Me.c_error.numeroActual(StringPool.GetString(938)) > 2 Then
-                        Me.SaveLicense(Me.c_error, vcod_tip_prog, clientep, metodop, fdescuentoP, series_p, nazurep, numerop, empresap, tip_licp, key)
+                        Me.SaveLicense(Me.c_error, vcod_tip_prog, nroAccesos, direccion, ciudad, pais, email, nroFacturas, nombre, telefono, version)
                     Else
-                        Me.UpdateDemoLicense(Me.c_error, tip_lic_act, clientep, metodop, fdescuentoP, series_p, nazurep, Me.c_error.ObtenerFechaCaducidad(), numerop, empresap, tip_licp, vcod_tip_prog, key)
+                        Me.UpdateDemoLicense(Me.c_error, tip_lic_act, nroAccesos, direccion, ciudad, pais, email, Me.c_error.ObtenerFechaCaducidad(), nroFacturas, nombre, telefono, vcod_tip_prog, version)
                     End If
                 End If
                 dt.Close()
@@ -200,91 +199,90 @@ Public Class CompruebaAz
 
     End Sub
 
-    Friend Function GetLastCheckDays() As Long
-        Dim dias As Long = 0
+    Friend Function GetAccessCount() As Long
+        Dim nroAccesos As Long = 0
 
         Dim consulta As String = StringPool.GetString(1216) & disco_num & proc & StringPool.GetString(333)
 
         Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consulta)
         If dt.Read Then
             If Not IsDBNull(dt(StringPool.GetString(1321))) Then
-                dias = CLng(dt(StringPool.GetString(1321)))
+                nroAccesos = CLng(dt(StringPool.GetString(1321)))
             End If
         End If
         dt.Close()
-        Return dias
+        Return nroAccesos
     End Function
 
-    Friend Function GetInstallationCount() As Long
-        Dim cli As Long = 0
+    Friend Function GetInvoiceCount() As Long
+        Dim nroFacturas As Long = 0
 
         Dim consulta As String = StringPool.GetString(1336)
-        Dim filtro As String = ""
 
-        Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consulta & filtro)
+        Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consulta)
         If dt.Read Then
             If Not IsDBNull(dt(StringPool.GetString(1445))) Then
-                cli = CLng(dt(StringPool.GetString(1445)))
+                nroFacturas = CLng(dt(StringPool.GetString(1445)))
             End If
         End If
         dt.Close()
-        Return cli
+        Return nroFacturas
     End Function
 
-    Friend Sub LoadProgramInfo(ByRef empresap As String, ByRef nazurep As String, ByRef tip_licp As String, ByRef fdescuentoP As String, ByRef series_p As String, ByRef metodop As String, ByRef key As String)
-        empresap = ""
-        nazurep = ""
-        tip_licp = ""
-        fdescuentoP = ""
-        series_p = ""
-        metodop = ""
+    Friend Sub LoadProgramInfo(ByRef nombre As String, ByRef email As String, ByRef telefono As String, ByRef ciudad As String, ByRef pais As String, ByRef direccion As String, ByRef version As String)
+        nombre = ""
+        email = ""
+        telefono = ""
+        ciudad = ""
+        pais = ""
+        direccion = ""
 
         Dim consultas As String = StringPool.GetString(1462)
         Dim dta As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consultas)
         If dta.Read Then
-            empresap = IIf(IsDBNull(dta(StringPool.GetString(1587))), "", dta(StringPool.GetString(1587)))
-            nazurep = IIf(IsDBNull(dta(StringPool.GetString(1600))), "", dta(StringPool.GetString(1600)))
-            tip_licp = IIf(IsDBNull(dta(StringPool.GetString(1611))), "", dta(StringPool.GetString(1611)))
-            fdescuentoP = IIf(IsDBNull(dta(StringPool.GetString(1628))), "", dta(StringPool.GetString(1628)))
-            metodop = IIf(IsDBNull(dta(StringPool.GetString(1647))), "", dta(StringPool.GetString(1647)))
+            nombre = IIf(IsDBNull(dta(StringPool.GetString(1587))), "", dta(StringPool.GetString(1587)))
+            email = IIf(IsDBNull(dta(StringPool.GetString(1600))), "", dta(StringPool.GetString(1600)))
+            telefono = IIf(IsDBNull(dta(StringPool.GetString(1611))), "", dta(StringPool.GetString(1611)))
+            ciudad = IIf(IsDBNull(dta(StringPool.GetString(1628))), "", dta(StringPool.GetString(1628)))
+            direccion = IIf(IsDBNull(dta(StringPool.GetString(1647))), "", dta(StringPool.GetString(1647)))
         End If
         dta.Close()
         consultas = StringPool.GetString(1666)
         dta = Me.CBase.ConsultaBD_DataTableReader(consultas)
         If dta.Read Then
-            series_p = IIf(IsDBNull(dta(0)), "", dta(0))
+            pais = IIf(IsDBNull(dta(0)), "", dta(0))
         End If
         dta.Close()
 
-        key = ""
+        version = ""
 
         consultas = StringPool.GetString(1747) & disco_num & proc & StringPool.GetString(333)
         dta = Me.CBase.ConsultaBD_DataTableReader(consultas)
         If dta.Read Then
-            key = CStr(dta(StringPool.GetString(1870)))
-            If Not key.Contains(StringPool.GetString(1885)) Then
-                key = desciframos_key(key)
+            version = CStr(dta(StringPool.GetString(1870)))
+            If Not version.Contains(StringPool.GetString(1885)) Then
+                version = formateaVersion(version)
             End If
         End If
         dta.Close()
     End Sub
 
-    Private Function desciframos_key(ByVal Key As String) As String
+    Private Function formateaVersion(ByVal version As String) As String
         Dim result As String = ""
-        If Key.Length = 3 Then
-            result = Key.Substring(0, 1) & StringPool.GetString(1885) & Key.Substring(1, 1) & StringPool.GetString(1885) & Key.Substring(Key.Length - 1, 1)
-        ElseIf Key.Length = 4 Then
-            result = Key.Substring(0, 1) & StringPool.GetString(1885) & Key.Substring(1, 2) & StringPool.GetString(1885) & Key.Substring(Key.Length - 1, 1)
+        If version.Length = 3 Then
+            result = version.Substring(0, 1) & StringPool.GetString(1885) & version.Substring(1, 1) & StringPool.GetString(1885) & version.Substring(version.Length - 1, 1)
+        ElseIf version.Length = 4 Then
+            result = version.Substring(0, 1) & StringPool.GetString(1885) & version.Substring(1, 2) & StringPool.GetString(1885) & version.Substring(version.Length - 1, 1)
             If Me.c_error.tipo_programa = StringPool.GetString(1888) Or Me.c_error.cod_tipo_programa >= 50 Then
-                result = Key.Substring(0, 2) & StringPool.GetString(1885) & Key.Substring(2, 1) & StringPool.GetString(1885) & Key.Substring(Key.Length - 1, 1)
+                result = version.Substring(0, 2) & StringPool.GetString(1885) & version.Substring(2, 1) & StringPool.GetString(1885) & version.Substring(version.Length - 1, 1)
             End If
-        ElseIf Key.Length > 4 Then
-            result = Key.Substring(0, 2) & StringPool.GetString(1885) & Key.Substring(2, 2) & StringPool.GetString(1885) & Key.Substring(Key.Length - 1, 1)
+        ElseIf version.Length > 4 Then
+            result = version.Substring(0, 2) & StringPool.GetString(1885) & version.Substring(2, 2) & StringPool.GetString(1885) & version.Substring(version.Length - 1, 1)
         End If
         Return result
     End Function
 
-    Friend Sub VerifyLicense(ByRef c_error As Utilidades.Utilidades1, ByVal licencia As String, ByVal cod_tip_prog As Integer, ByVal dias As Long, ByVal metodop As String, ByVal fdescuentoP As String, ByVal series_p As String, ByVal nazurep As String, ByVal numerop As Long, ByVal empresap As String, ByVal tip_licp As String, ByVal key As String)
+    Friend Sub VerifyLicense(ByRef c_error As Utilidades.Utilidades1, ByVal licencia As String, ByVal cod_tip_prog As Integer, ByVal nroAccesos As Long, ByVal direccion As String, ByVal ciudad As String, ByVal pais As String, ByVal email As String, ByVal nroFacturas As Long, ByVal nombre As String, ByVal telefono As String, ByVal version As String)
         Dim sw_actualizar As Boolean = True
 
         Dim cMetodop As String = GetLicenseKey(False)
@@ -324,7 +322,7 @@ Public Class CompruebaAz
                     Dim adtos_64 As String = ObtenerID_migracion()
                     Dim id_migracionAzure As Long = 0
 
-                    Dim terminar As Boolean = proxy.ComprobarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), dias, metodop, fdescuentoP, series_p, nazurep, key, numerop, empresap, tip_licp, c_error.obtenerF_Instalacion(), c_error.ObtenerFechaCaducidad(), c_error.ObtenerTipoLic(), resultado, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuento, vid_migracion, adtos_64, id_migracionAzure)
+                    Dim terminar As Boolean = proxy.ComprobarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), nroAccesos, direccion, ciudad, pais, email, version, nroFacturas, nombre, telefono, c_error.obtenerF_Instalacion(), c_error.ObtenerFechaCaducidad(), c_error.ObtenerTipoLic(), resultado, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuento, vid_migracion, adtos_64, id_migracionAzure)
 
                     If terminar Then
                         Me.CBase.GrabacionBD(StringPool.GetString(1907) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
@@ -396,7 +394,7 @@ Public Class CompruebaAz
         Me.CBase.GrabacionBD(StringPool.GetString(3097) & CStr(id_migracion) & StringPool.GetString(3263) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
     End Sub
 
-    Friend Sub UpdateDemoLicense(ByRef c_error As Utilidades.Utilidades1, ByVal tip_lic_act As Integer, ByVal dias As Long, ByVal metodop As String, ByVal fdescuentoP As String, ByVal series_p As String, ByVal nazurep As String, ByVal fechaCad As Date, ByVal numerop As Long, ByVal empresap As String, ByVal tip_licp As String, ByVal cod_tip_prog As Integer, ByVal key As String)
+    Friend Sub UpdateDemoLicense(ByRef c_error As Utilidades.Utilidades1, ByVal tip_lic_act As Integer, ByVal nroAccesos As Long, ByVal direccion As String, ByVal ciudad As String, ByVal pais As String, ByVal email As String, ByVal fechaCad As Date, ByVal nroFacturas As Long, ByVal nombre As String, ByVal telefono As String, ByVal cod_tip_prog As Integer, ByVal version As String)
         Dim sw_actualizar As Boolean = False
         If tip_lic_act = 0 Or tip_lic_act = 4 Or tip_lic_act = 8 Or tip_lic_act = 5 Then
             sw_actualizar = True
@@ -444,7 +442,7 @@ Public Class CompruebaAz
                     Dim adtos_64 As String = ObtenerID_migracion()
                     Dim id_migracionAzure As Long = 0
 
-                    proxy.ActualizarDemo(clave, Me.disco_num, Me.procAzure, dias, metodop, fdescuentoP, series_p, cod_tip_prog, nazurep, c_error.obtenerF_Instalacion(), fechaCad, tip_lic_act, key, numerop, empresap, tip_licp, "", Me.sitioDescarga, fcad, tipoLic, descuento, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuentoAzure, vid_migracion, adtos_64, id_migracionAzure)
+                    proxy.ActualizarDemo(clave, Me.disco_num, Me.procAzure, nroAccesos, direccion, ciudad, pais, cod_tip_prog, email, c_error.obtenerF_Instalacion(), fechaCad, tip_lic_act, version, nroFacturas, nombre, telefono, "", Me.sitioDescarga, fcad, tipoLic, descuento, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuentoAzure, vid_migracion, adtos_64, id_migracionAzure)
                     c_error.TipoLicAz = tipoLic
                     c_error.fCadAz = fcad
                     Me.DescuentoAz = descuento
@@ -542,7 +540,7 @@ Public Class CompruebaAz
 
     End Sub
 
-    Friend Sub SaveLicense(ByRef c_error As Utilidades.Utilidades1, ByVal cod_tip_prog As Integer, ByVal dias As Long, ByVal metodop As String, ByVal fdescuentoP As String, ByVal series_p As String, ByVal nazurep As String, ByVal numerop As Long, ByVal empresap As String, ByVal tip_licp As String, ByVal key As String)
+    Friend Sub SaveLicense(ByRef c_error As Utilidades.Utilidades1, ByVal cod_tip_prog As Integer, ByVal nroAccesos As Long, ByVal direccion As String, ByVal ciudad As String, ByVal pais As String, ByVal email As String, ByVal nroFacturas As Long, ByVal nombre As String, ByVal telefono As String, ByVal version As String)
         Dim resultado As String = ""
         Dim factory As ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1) = Nothing
         Try
@@ -559,7 +557,7 @@ Public Class CompruebaAz
 
                 Dim numero_li As Integer = -1
                 Dim todoBien As Boolean = proxy.GrabarLicencia(clave, c_error.obtenerF_Instalacion, fcad, vcod_tip_prog, tip_lic_act,
-                                                               fdescuentoP, series_p, nazurep, empresap, tip_licp, resultado, numero_li, Me.disco_num, Me.procAzure, key, dias, numerop, "")
+                                                               ciudad, pais, email, nombre, telefono, resultado, numero_li, Me.disco_num, Me.procAzure, version, nroAccesos, nroFacturas, "")
                 If todoBien Then
                     Me.actualizaLicEn_Aplic_Aux(clave)
                     Me.CBase.GrabacionBD(StringPool.GetString(1907) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
