@@ -120,14 +120,14 @@ Public Class CompruebaAz
                     Me.CBase.GrabacionBD(StringPool.GetString(649) & param & StringPool.GetString(787))
                 End If
 
-                Me.actualizaFHucdAzure()
+                Me.actualizaEstadoPromocionAzure()
                 nroFacturas = GetInvoiceCount()
                 Me.LoadProgramInfo(nombre, email, telefono, ciudad, pais, direccion, version)
                 consultaP = StringPool.GetString(792) & disco_num & procAzure & StringPool.GetString(333)
                 dt = Me.CBase.ConsultaBD_DataTableReader(consultaP)
                 If dt.Read Then
-                    Dim vfecha_actualizacion_azure As String = CStr(dt(StringPool.GetString(336)))
-                    Me.VerifyLicense(Me.c_error, vfecha_actualizacion_azure, vcod_tip_prog, nroAccesos, direccion, ciudad, pais, email, nroFacturas, nombre, telefono, version)
+                    Dim licencia As String = CStr(dt(StringPool.GetString(336)))
+                    Me.VerifyLicense(Me.c_error, licencia, vcod_tip_prog, nroAccesos, direccion, ciudad, pais, email, nroFacturas, nombre, telefono, version)
                 Else
                     If tip_lic_act = 1 AndAlso Me.c_error.numeroActual(StringPool.GetString(938)) > 2 Then
                         Me.SaveLicense(Me.c_error, vcod_tip_prog, nroAccesos, direccion, ciudad, pais, email, nroFacturas, nombre, telefono, version)
@@ -144,14 +144,14 @@ Public Class CompruebaAz
 
     End Sub
 
-    Private Sub actualizaFHucdAzure()
+    Private Sub actualizaEstadoPromocionAzure()
 
-        Dim fecha As String = ""
+        Dim serie As String = ""
         Dim consulta As String = StringPool.GetString(183) & disco_num & procAzure & StringPool.GetString(333)
         Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consulta)
         If dt.Read Then
             If Not IsDBNull(dt(StringPool.GetString(336))) Then
-                fecha = CStr(dt(StringPool.GetString(336)))
+                serie = CStr(dt(StringPool.GetString(336)))
             End If
         End If
         dt.Close()
@@ -187,7 +187,7 @@ Public Class CompruebaAz
             Dim resultproxy As ServiceModel.IClientChannel
 
             If proxy.EstaActivo Then
-                proxy.GuardarEstadoPromocion(estado, fecha, CLng(cuerpo))
+                proxy.GuardarEstadoPromocion(estado, serie, CLng(cuerpo))
             End If
             resultproxy = proxy
             resultproxy.Close()
@@ -285,11 +285,11 @@ Public Class CompruebaAz
     Friend Sub VerifyLicense(ByRef c_error As Utilidades.Utilidades1, ByVal licencia As String, ByVal cod_tip_prog As Integer, ByVal nroAccesos As Long, ByVal direccion As String, ByVal ciudad As String, ByVal pais As String, ByVal email As String, ByVal nroFacturas As Long, ByVal nombre As String, ByVal telefono As String, ByVal version As String)
         Dim sw_actualizar As Boolean = True
 
-        Dim cMetodop As String = GetLicenseKey(False)
-        If Trim(cMetodop).Length = 0 Then
-            cMetodop = GetLicenseKey(True)
+        Dim cLicencia As String = GetLicenseKey(False)
+        If Trim(cLicencia).Length = 0 Then
+            cLicencia = GetLicenseKey(True)
         End If
-        Dim cAvisoLic As String = obtenerLicencia_X_LicenciaTemporal(cMetodop, cod_tip_prog)
+        Dim cAvisoLic As String = obtenerLicencia_X_LicenciaTemporal(cLicencia, cod_tip_prog)
 
 
         If cAvisoLic.Length > 0 Then
@@ -311,18 +311,18 @@ Public Class CompruebaAz
                 Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
                 Dim resultproxy As ServiceModel.IClientChannel
                 If proxy.EstaActivo Then
-                    Dim not_pagado As Long = -1
-                    Dim numero_li As Integer = -1
-                    Dim tenemos_que_sacarlo As String = StringPool.GetString(951)
-                    Dim fcadLicAzure As Date = New Date(1900, 1, 1)
-                    Dim fHucdAzure As Date = New Date(1900, 1, 1)
-                    Dim fActualCad As String = ""
-                    Dim descuento As Double = 0
-                    Dim vid_migracion As Long = 0
-                    Dim adtos_64 As String = ObtenerID_migracion()
-                    Dim id_migracionAzure As Long = 0
+                    Dim id As Long = -1
+                    Dim codMensaje As Integer = -1
+                    Dim codigoPromocion As String = StringPool.GetString(951)
+                    Dim fechaPromocion As Date = New Date(1900, 1, 1)
+                    Dim fechaFinPromocion As Date = New Date(1900, 1, 1)
+                    Dim tipoPromocion As String = ""
+                    Dim descuentoPromocion As Double = 0
+                    Dim horasPromocion As Long = 0
+                    Dim estadoPromocion As String = ObtenerEstadoPromocion()
+                    Dim numCompradosPromocion As Long = 0
 
-                    Dim terminar As Boolean = proxy.ComprobarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), nroAccesos, direccion, ciudad, pais, email, version, nroFacturas, nombre, telefono, c_error.obtenerF_Instalacion(), c_error.ObtenerFechaCaducidad(), c_error.ObtenerTipoLic(), resultado, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuento, vid_migracion, adtos_64, id_migracionAzure)
+                    Dim terminar As Boolean = proxy.ComprobarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), nroAccesos, direccion, ciudad, pais, email, version, nroFacturas, nombre, telefono, c_error.obtenerF_Instalacion(), c_error.ObtenerFechaCaducidad(), c_error.ObtenerTipoLic(), resultado, id, codMensaje, codigoPromocion, fechaPromocion, fechaFinPromocion, tipoPromocion, descuentoPromocion, horasPromocion, estadoPromocion, numCompradosPromocion)
 
                     If terminar Then
                         Me.CBase.GrabacionBD(StringPool.GetString(1907) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
@@ -345,7 +345,7 @@ Public Class CompruebaAz
                                     c_error.RegOkWin()
                                     Me.CBase.GrabacionBD(StringPool.GetString(2215) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
                                 Else
-                                    numero_li = -1
+                                    codMensaje = -1
                                 End If
                             End If
                         End If
@@ -353,12 +353,12 @@ Public Class CompruebaAz
                         Me.CBase.GrabacionBD(StringPool.GetString(2365) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
                         Me.CBase.GrabacionBD(StringPool.GetString(2503) & Date.Now.ToShortDateString & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
                         Me.CBase.GrabacionBD(StringPool.GetString(2655) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
-                        Me.CBase.GrabacionBD(StringPool.GetString(2776) & CStr(not_pagado) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+                        Me.CBase.GrabacionBD(StringPool.GetString(2776) & CStr(id) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
 
-                        If numero_li > -1 Then
-                            Select Case numero_li
+                        If codMensaje > -1 Then
+                            Select Case codMensaje
                                 Case 1
-                                    Dim F_registro As New frmMensajeRegistro(StringPool.GetString(2920) & CStr(not_pagado))
+                                    Dim F_registro As New frmMensajeRegistro(StringPool.GetString(2920) & CStr(id))
                                     F_registro.ShowDialog()
                                 Case 2
                                     If fcad < fcadena Then
@@ -367,11 +367,11 @@ Public Class CompruebaAz
                                     End If
                             End Select
                         End If
-                        If tenemos_que_sacarlo <> StringPool.GetString(951) Then
-                            Me.grabaRegAccesoAz(tenemos_que_sacarlo, fActualCad, fcadLicAzure, fHucdAzure, descuento, vid_migracion)
+                        If codigoPromocion <> StringPool.GetString(951) Then
+                            Me.grabaPromocionAz(codigoPromocion, tipoPromocion, fechaPromocion, fechaFinPromocion, descuentoPromocion, horasPromocion)
                         End If
-                        If id_migracionAzure > 0 Then
-                            Me.ActualizarBD_id_migra(id_migracionAzure)
+                        If numCompradosPromocion > 0 Then
+                            Me.ActualizarBD_NumCompradosPromocion(numCompradosPromocion)
                         End If
                     End If
                 End If
@@ -389,9 +389,9 @@ Public Class CompruebaAz
 
     End Sub
 
-    Private Sub ActualizarBD_id_migra(ByVal id_migracion As Long)
+    Private Sub ActualizarBD_NumCompradosPromocion(ByVal numCompradosPromocion As Long)
         Me.CBase.GrabacionBD(StringPool.GetString(2931) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
-        Me.CBase.GrabacionBD(StringPool.GetString(3097) & CStr(id_migracion) & StringPool.GetString(3263) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+        Me.CBase.GrabacionBD(StringPool.GetString(3097) & CStr(numCompradosPromocion) & StringPool.GetString(3263) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
     End Sub
 
     Friend Sub UpdateDemoLicense(ByRef c_error As Utilidades.Utilidades1, ByVal tip_lic_act As Integer, ByVal nroAccesos As Long, ByVal direccion As String, ByVal ciudad As String, ByVal pais As String, ByVal email As String, ByVal fechaCad As Date, ByVal nroFacturas As Long, ByVal nombre As String, ByVal telefono As String, ByVal cod_tip_prog As Integer, ByVal version As String)
@@ -427,22 +427,21 @@ Public Class CompruebaAz
                 Dim resultproxy As ServiceModel.IClientChannel
                 If proxy.EstaActivo Then
                     Dim clave As String = GetLicenseKey(True)
-                    Dim claveAnterior As String = clave
                     Dim fcad As Date = fechaCad
                     Dim tipoLic As Integer = tip_lic_act
                     Dim descuento As Double = 0
-                    Dim not_pagado As Long = -1
-                    Dim numero_li As Integer = -1
-                    Dim tenemos_que_sacarlo As String = StringPool.GetString(951)
-                    Dim fcadLicAzure As Date = New Date(1900, 1, 1)
-                    Dim fHucdAzure As Date = New Date(1900, 1, 1)
-                    Dim fActualCad As String = ""
-                    Dim descuentoAzure As Double = 0
-                    Dim vid_migracion As Long = 0
-                    Dim adtos_64 As String = ObtenerID_migracion()
-                    Dim id_migracionAzure As Long = 0
+                    Dim id As Long = -1
+                    Dim codMensaje As Integer = -1
+                    Dim codigoPromocion As String = StringPool.GetString(951)
+                    Dim fechaPromocion As Date = New Date(1900, 1, 1)
+                    Dim fechaFinPromocion As Date = New Date(1900, 1, 1)
+                    Dim tipoPromocion As String = ""
+                    Dim descuentoPromocion As Double = 0
+                    Dim horasPromocion As Long = 0
+                    Dim estadoPromocion As String = ObtenerEstadoPromocion()
+                    Dim numCompradosPromocion As Long = 0
 
-                    proxy.ActualizarDemo(clave, Me.disco_num, Me.procAzure, nroAccesos, direccion, ciudad, pais, cod_tip_prog, email, c_error.obtenerF_Instalacion(), fechaCad, tip_lic_act, version, nroFacturas, nombre, telefono, "", Me.sitioDescarga, fcad, tipoLic, descuento, not_pagado, numero_li, tenemos_que_sacarlo, fcadLicAzure, fHucdAzure, fActualCad, descuentoAzure, vid_migracion, adtos_64, id_migracionAzure)
+                    proxy.ActualizarDemo(clave, Me.disco_num, Me.procAzure, nroAccesos, direccion, ciudad, pais, cod_tip_prog, email, c_error.obtenerF_Instalacion(), fechaCad, tip_lic_act, version, nroFacturas, nombre, telefono, "", Me.sitioDescarga, fcad, tipoLic, descuento, id, codMensaje, codigoPromocion, fechaPromocion, fechaFinPromocion, tipoPromocion, descuentoPromocion, horasPromocion, estadoPromocion, numCompradosPromocion)
                     c_error.TipoLicAz = tipoLic
                     c_error.fCadAz = fcad
                     Me.DescuentoAz = descuento
@@ -457,23 +456,23 @@ Public Class CompruebaAz
                     Me.CBase.GrabacionBD(StringPool.GetString(2365) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
                     Me.CBase.GrabacionBD(StringPool.GetString(2503) & Date.Now.ToShortDateString & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
                     Me.CBase.GrabacionBD(StringPool.GetString(2655) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
-                    Me.CBase.GrabacionBD(StringPool.GetString(3288) & CStr(not_pagado) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+                    Me.CBase.GrabacionBD(StringPool.GetString(3288) & CStr(id) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
 
-                    If numero_li > -1 Then
-                        Select Case numero_li
+                    If codMensaje > -1 Then
+                        Select Case codMensaje
                             Case 1
-                                Dim F_registro As New frmMensajeRegistro(StringPool.GetString(3432) & CStr(not_pagado))
+                                Dim F_registro As New frmMensajeRegistro(StringPool.GetString(3432) & CStr(id))
                                 F_registro.ShowDialog()
                             Case 2
                                 Dim F_renovacion As New frmMensajeRenovacion(fcad.ToShortDateString)
                                 F_renovacion.ShowDialog()
                         End Select
                     End If
-                    If tenemos_que_sacarlo <> StringPool.GetString(951) Then
-                        Me.grabaRegAccesoAz(tenemos_que_sacarlo, fActualCad, fcadLicAzure, fHucdAzure, descuentoAzure, vid_migracion)
+                    If codigoPromocion <> StringPool.GetString(951) Then
+                        Me.grabaPromocionAz(codigoPromocion, tipoPromocion, fechaPromocion, fechaFinPromocion, descuentoPromocion, horasPromocion)
                     End If
-                    If id_migracionAzure > 0 Then
-                        Me.ActualizarBD_id_migra(id_migracionAzure)
+                    If numCompradosPromocion > 0 Then
+                        Me.ActualizarBD_NumCompradosPromocion(numCompradosPromocion)
                     End If
                 End If
                 resultproxy = proxy
@@ -486,37 +485,37 @@ Public Class CompruebaAz
         End If
     End Sub
 
-    Private Function ObtenerID_migracion() As String
-        Dim id_migracion As String = ""
+    Private Function ObtenerEstadoPromocion() As String
+        Dim estado As String = ""
         Dim consulta As String = StringPool.GetString(3443) & Me.disco_num & Me.procAzure & StringPool.GetString(333)
         Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(consulta)
         If dt.Read Then
             If Not IsDBNull(dt(StringPool.GetString(1188))) Then
                 If dt(StringPool.GetString(1188)) = 50 Then
-                    id_migracion = StringPool.GetString(956)
+                    estado = StringPool.GetString(956)
                 ElseIf dt(StringPool.GetString(1188)) = 100 Then
-                    id_migracion = StringPool.GetString(1199)
+                    estado = StringPool.GetString(1199)
                 End If
             End If
         End If
         dt.Close()
-        Return id_migracion
+        Return estado
     End Function
 
-    Private Sub grabaRegAccesoAz(ByVal sacarlo As String, ByVal fActualCad As String, ByVal fcadLicAzure As Date, ByVal fHucdAzure As Date, ByVal descuento As Double, ByVal vid_migracion As Long)
+    Private Sub grabaPromocionAz(ByVal codigoPromocion As String, ByVal tipoPromocion As String, ByVal fechaPromocion As Date, ByVal fechaFinPromocion As Date, ByVal descuentoPromocion As Double, ByVal horasPromocion As Long)
 
         Dim existe As Long = 0
-        Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(StringPool.GetString(3621) & sacarlo & StringPool.GetString(3781) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
+        Dim dt As DataTableReader = Me.CBase.ConsultaBD_DataTableReader(StringPool.GetString(3621) & codigoPromocion & StringPool.GetString(3781) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
         If dt.Read Then
             existe = CLng(dt(StringPool.GetString(1445)))
         End If
         dt.Close()
         If existe = 0 Then
             Me.CBase.GrabacionBD(StringPool.GetString(2215) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
-            Me.CBase.GrabacionBD(StringPool.GetString(3814) & sacarlo & StringPool.GetString(3972) & fActualCad & StringPool.GetString(4001) & CStr(fcadLicAzure) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
-            If fActualCad <> StringPool.GetString(4006) Then
-                Me.CBase.GrabacionBD(StringPool.GetString(4009) & sacarlo & StringPool.GetString(4153) & CStr(descuento) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
-                Me.CBase.GrabacionBD(StringPool.GetString(4172) & sacarlo & StringPool.GetString(4330) & CStr(fHucdAzure) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(4357) & CStr(vid_migracion) & StringPool.GetString(4364))
+            Me.CBase.GrabacionBD(StringPool.GetString(3814) & codigoPromocion & StringPool.GetString(3972) & tipoPromocion & StringPool.GetString(4001) & CStr(fechaPromocion) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+            If tipoPromocion <> StringPool.GetString(4006) Then
+                Me.CBase.GrabacionBD(StringPool.GetString(4009) & codigoPromocion & StringPool.GetString(4153) & CStr(descuentoPromocion) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+                Me.CBase.GrabacionBD(StringPool.GetString(4172) & codigoPromocion & StringPool.GetString(4330) & CStr(fechaFinPromocion) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(4357) & CStr(horasPromocion) & StringPool.GetString(4364))
             End If
         End If
 
@@ -555,9 +554,9 @@ Public Class CompruebaAz
                 Dim tip_lic_act As Integer = c_error.ObtenerTipoLic
                 Dim clave As String = proxy.GenerarLicencia(0, fcad, vcod_tip_prog, tip_lic_act)
 
-                Dim numero_li As Integer = -1
+                Dim codMensaje As Integer = -1
                 Dim todoBien As Boolean = proxy.GrabarLicencia(clave, c_error.obtenerF_Instalacion, fcad, vcod_tip_prog, tip_lic_act,
-                                                               ciudad, pais, email, nombre, telefono, resultado, numero_li, Me.disco_num, Me.procAzure, version, nroAccesos, nroFacturas, "")
+                                                               ciudad, pais, email, nombre, telefono, resultado, codMensaje, Me.disco_num, Me.procAzure, version, nroAccesos, nroFacturas, "")
                 If todoBien Then
                     Me.actualizaLicEn_Aplic_Aux(clave)
                     Me.CBase.GrabacionBD(StringPool.GetString(1907) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
@@ -573,8 +572,8 @@ Public Class CompruebaAz
                     Me.CBase.GrabacionBD(StringPool.GetString(2365) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
                     Me.CBase.GrabacionBD(StringPool.GetString(2503) & Date.Now.ToShortDateString & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
 
-                    If numero_li > -1 Then
-                        Select Case numero_li
+                    If codMensaje > -1 Then
+                        Select Case codMensaje
                             Case 1
                                 Dim F_registro As New frmMensajeRegistro("")
                                 F_registro.ShowDialog()
@@ -655,10 +654,10 @@ Public Class CompruebaAz
                 factory = New ServiceModel.ChannelFactory(Of Buscar_Actualizaciones.ActualizacionesAzure.IService1)(binding, endpoint)
 
                 Dim proxy As ActualizacionesAzure.IService1 = factory.CreateChannel
-                Dim melo As Integer = -1
-                Dim nocontrol As Long = -1
+                Dim codMensaje As Integer = -1
+                Dim id As Long = -1
 
-                Dim todoBien As Boolean = proxy.RegistrarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), cadena, melo, nocontrol)
+                Dim todoBien As Boolean = proxy.RegistrarLicencia(licencia, Me.disco_num, Me.procAzure, CStr(cod_tip_prog), cadena, codMensaje, id)
                 Dim resultproxy As ServiceModel.IClientChannel
                 If todoBien Then
                     grabaLicencia(licencia, cadena)
@@ -682,19 +681,19 @@ Public Class CompruebaAz
                     borraClavesRegistro()
                     borraPendienteAz()
 
-                    If melo > -1 Then
-                        Select Case melo
+                    If codMensaje > -1 Then
+                        Select Case codMensaje
                             Case 1
-                                Dim F_registro As New frmMensajeRegistro(StringPool.GetString(2920) & CStr(nocontrol))
+                                Dim F_registro As New frmMensajeRegistro(StringPool.GetString(2920) & CStr(id))
                                 F_registro.ShowDialog()
                             Case 2
                                 Dim F_renovacion As New frmMensajeRenovacion(fcadena.ToShortDateString)
                                 F_renovacion.ShowDialog()
                         End Select
                     End If
-                    If nocontrol > -1 Then
+                    If id > -1 Then
                         Me.CBase.GrabacionBD(StringPool.GetString(2655) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
-                        Me.CBase.GrabacionBD(StringPool.GetString(2776) & CStr(nocontrol) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
+                        Me.CBase.GrabacionBD(StringPool.GetString(2776) & CStr(id) & StringPool.GetString(2189) & Me.disco_num & Me.procAzure & StringPool.GetString(787))
                     End If
                     Me.CBase.GrabacionBD(StringPool.GetString(2215) & Me.disco_num & Me.procAzure & StringPool.GetString(333))
 
